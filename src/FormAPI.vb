@@ -108,7 +108,7 @@ Public Class FormAPI
             ' names take more than one byte each.
             Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(BSON)
             Dim jsURL As String
-            jsURL = "https://registro.example/apiupdins"
+            jsURL = My.Settings.URLREGISTRO & "/apiupdins"
 
             ' This sets TLS 1.2 for the whole process, not just this request.
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
@@ -192,7 +192,7 @@ Public Class FormAPI
 
             Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(BSON)
             Dim jsURL As String
-            jsURL = "https://registro.example/apiupdins000x"
+            jsURL = My.Settings.URLREGISTRO & "/apiupdins000x"
 
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
             Dim httpRequest As System.Net.HttpWebRequest = TryCast(System.Net.WebRequest.Create(jsURL), System.Net.HttpWebRequest)

@@ -43,6 +43,24 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://registro.example")>  _
+        Public ReadOnly Property URLREGISTRO() As String
+            Get
+                Return CType(Me("URLREGISTRO"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://licencas.example")>  _
+        Public ReadOnly Property URLLICENCAS() As String
+            Get
+                Return CType(Me("URLLICENCAS"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
