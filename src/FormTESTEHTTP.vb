@@ -11,7 +11,7 @@ Public Class FormTESTEHTTP
     End Sub
     Sub TESTEHTTP()
         'ESTA COM PROBLEMA COM ERRO DE LIC ANTIGA SER DESATIVADA
-        Dim xURL As String = "https://licencas.example"
+        Dim xURL As String = My.Settings.URLLICENCAS
         ' WebRequest.Create returns a WebRequest. Assigning it to HttpWebRequest relies on an
         ' implicit narrowing conversion, which works because an https address yields an
         ' HttpWebRequest.
@@ -29,7 +29,7 @@ Public Class FormTESTEHTTP
 
     Private Sub BTTESTEHTTP1_Click(sender As Object, e As EventArgs) Handles BTTESTEHTTP1.Click
         'ASSIM TAMBEM NAO FUNCIONOU READBASIC
-        Dim xURL As String = "https://licencas.example"
+        Dim xURL As String = My.Settings.URLLICENCAS
         Dim request As HttpWebRequest = WebRequest.Create(xURL)
         Dim myCache As New CredentialCache
         ' The cache only hands these credentials to requests under this URI that the server
@@ -51,7 +51,7 @@ Public Class FormTESTEHTTP
     End Sub
 
     Private Sub BTTESTEHTTP2_Click(sender As Object, e As EventArgs) Handles BTTESTEHTTP2.Click
-        Dim uriAdress As New Uri("https://licencas.example")
+        Dim uriAdress As New Uri(My.Settings.URLLICENCAS)
         Dim myRequest As WebRequest = WebRequest.Create(uriAdress)
         ' DefaultCredentials are those of the Windows user running the program.
         myRequest.Credentials = CredentialCache.DefaultCredentials
@@ -72,7 +72,7 @@ Public Class FormTESTEHTTP
 
     Private Sub BTTESTEWEB_Click(sender As Object, e As EventArgs) Handles BTTESTEWEB.Click
         'FUNCIONOU
-        Dim xURLXXX As String = "https://licencas.example"
+        Dim xURLXXX As String = My.Settings.URLLICENCAS
         Dim client As New WebClient
         Dim json As String = client.DownloadString(xURLXXX)
         client.Dispose()

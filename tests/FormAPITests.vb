@@ -10,6 +10,8 @@ Public Class FormAPITests
     Private ReadOnly Server As New LoopbackServer
     ' The text of each message box that opened, in order; the timer closes them.
     Private ReadOnly Messages As New List(Of String)
+    ' The buttons of the HTTP test window that the timer clicked, and the timer's ticks.
+    Private Clicked, Ticks As Integer
 
     Public Sub New()
         SELMENO.My.Settings("URLREGISTRO") = Server.Url
@@ -46,12 +48,27 @@ Public Class FormAPITests
         End Using
     End Function
 
+    ' Each tick closes an open message box, keeping its text; else, in the HTTP test window, clicks
+    ' the next of its four buttons once the last click's message box is closed, then closes it.
+    ' After 30 seconds it closes every form, so that a job that hangs fails the test.
     Private Sub CloseDialogs(sender As Object, e As EventArgs)
+        Ticks += 1
         For Each dialog In Application.OpenForms.Cast(Of Form)().ToList()
             Dim text = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If text IsNot Nothing Then
                 Messages.Add(CStr(text.GetValue(dialog)))
                 dialog.Close()
+                Return
+            End If
+        Next
+        For Each dialog In Application.OpenForms.Cast(Of Form)().ToList()
+            Dim window = TryCast(dialog, SELMENO.FormTESTEHTTP)
+            If Ticks > 600 OrElse (window IsNot Nothing AndAlso Clicked = 4) Then
+                dialog.Close()
+            ElseIf window IsNot Nothing AndAlso Messages.Count = Clicked Then
+                Dim buttons = {window.BTTESTEHTTP, window.BTTESTEHTTP1, window.BTTESTEHTTP2, window.BTTESTEWEB}
+                window.BeginInvoke(New Action(AddressOf buttons(Clicked).PerformClick))
+                Clicked += 1
             End If
         Next
     End Sub
@@ -85,6 +102,21 @@ Public Class FormAPITests
         Server.Reply = "{}"
         Assert.Equal(2, RunFormAPI("APIINS000"))
         Assert.Single(Messages)
+    End Sub
+
+    <Fact>
+    Public Sub TesteexeButtonsEachGetTheLicenceServerAndShowItsAnswer()
+        Server.Reply = "RECUSADO"
+        Assert.Equal(-1, RunFormAPI("TESTEEXE"))
+        Assert.Equal(4, Clicked)
+        Assert.Equal(Enumerable.Repeat("GET / ", 4), Server.Requests)
+        Assert.Equal(Enumerable.Repeat("RECUSADO", 4), Messages)
+    End Sub
+
+    <Fact>
+    Public Sub AnyOtherApisubLeavesRetcodAsItWas()
+        Assert.Equal(-1, RunFormAPI("NADA"))
+        Assert.Empty(Server.Requests)
     End Sub
 
 End Class
