@@ -1,6 +1,7 @@
 Imports System.Net
 Imports System.Text
 Imports System.IO
+Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 Public Class FormAPI
 
@@ -95,14 +96,13 @@ Public Class FormAPI
             Dim BSON As String
             BSON = ""
 
-            ' Values go between quotes unescaped, so the body stays valid JSON only while none of
-            ' them holds a double quote or backslash.
-            BSON = "{""nserie0"": " & Chr(34) & XNSERIE0 & Chr(34) & "," &
-                      """uname"": " & Chr(34) & XUNAME & Chr(34) & "," &
-                      """cname"": " & Chr(34) & XCNAME & Chr(34) & "," &
+            ' JsonConvert.ToString quotes each value and escapes any double quote or backslash in it.
+            BSON = "{""nserie0"": " & JsonConvert.ToString(XNSERIE0) & "," &
+                      """uname"": " & JsonConvert.ToString(XUNAME) & "," &
+                      """cname"": " & JsonConvert.ToString(XCNAME) & "," &
                       """ndata"": " & Chr(34) & ndata & Chr(34) & "," &
                       """nhora"": " & Chr(34) & nhora & Chr(34) & "," &
-                      """chave"": " & Chr(34) & XTIPO & Chr(34) & "}"
+                      """chave"": " & JsonConvert.ToString(XTIPO) & "}"
 
             ' ContentLength must count these UTF-8 bytes, not string characters, because accented
             ' names take more than one byte each.
@@ -118,16 +118,17 @@ Public Class FormAPI
             httpRequest.ContentLength = byteArray.Length
             httpRequest.ContentType = "application/json"
             httpRequest.Method = "PUT"
-            Dim dataStream As Stream = httpRequest.GetRequestStream
-            dataStream.Write(byteArray, 0, byteArray.Length)
+            Using dataStream As Stream = httpRequest.GetRequestStream
+                dataStream.Write(byteArray, 0, byteArray.Length)
+            End Using
             ' A non-success HTTP status throws here, which ends in the Catch with RETCOD 0.
-            Dim response As WebResponse = httpRequest.GetResponse
-            Dim responseStream As Stream = response.GetResponseStream
-            Dim reader As New StreamReader(responseStream)
-            Dim responseFromServer As String = reader.ReadToEnd
-            dataStream.Close()
-            reader.Close()
-            JSON = responseFromServer
+            Using response As WebResponse = httpRequest.GetResponse
+                Dim responseStream As Stream = response.GetResponseStream
+                Dim reader As New StreamReader(responseStream)
+                Dim responseFromServer As String = reader.ReadToEnd
+                reader.Close()
+                JSON = responseFromServer
+            End Using
 
 
             If Len(JSON) > 0 Then
@@ -153,6 +154,9 @@ Public Class FormAPI
                 RETCOD = 3
             End If
 
+        Catch ex As WebException When ex.Response IsNot Nothing
+            ex.Response.Close()
+            RETCOD = 0
         Catch
             RETCOD = 0
         End Try
@@ -184,9 +188,9 @@ Public Class FormAPI
         Try
             Dim BSON As String
             BSON = ""
-            BSON = "{""nvxx"": " & Chr(34) & XVXX & Chr(34) & "," &
-                       """uname"": " & Chr(34) & XUNAME & Chr(34) & "," &
-                       """cname"": " & Chr(34) & XCNAME & Chr(34) & "," &
+            BSON = "{""nvxx"": " & JsonConvert.ToString(XVXX) & "," &
+                       """uname"": " & JsonConvert.ToString(XUNAME) & "," &
+                       """cname"": " & JsonConvert.ToString(XCNAME) & "," &
                        """ndata"": " & Chr(34) & ndata & Chr(34) & "," &
                        """nhora"": " & Chr(34) & nhora & Chr(34) & "}"
 
@@ -201,15 +205,16 @@ Public Class FormAPI
             httpRequest.ContentLength = byteArray.Length
             httpRequest.ContentType = "application/json"
             httpRequest.Method = "PUT"
-            Dim dataStream As Stream = httpRequest.GetRequestStream
-            dataStream.Write(byteArray, 0, byteArray.Length)
-            Dim response As WebResponse = httpRequest.GetResponse
-            Dim responseStream As Stream = response.GetResponseStream
-            Dim reader As New StreamReader(responseStream)
-            Dim responseFromServer As String = reader.ReadToEnd
-            dataStream.Close()
-            reader.Close()
-            JSON = responseFromServer
+            Using dataStream As Stream = httpRequest.GetRequestStream
+                dataStream.Write(byteArray, 0, byteArray.Length)
+            End Using
+            Using response As WebResponse = httpRequest.GetResponse
+                Dim responseStream As Stream = response.GetResponseStream
+                Dim reader As New StreamReader(responseStream)
+                Dim responseFromServer As String = reader.ReadToEnd
+                reader.Close()
+                JSON = responseFromServer
+            End Using
 
 
             If Len(JSON) > 0 Then
@@ -238,6 +243,9 @@ Public Class FormAPI
                 RETCOD = 3
             End If
 
+        Catch ex As WebException When ex.Response IsNot Nothing
+            ex.Response.Close()
+            RETCOD = 0
         Catch
             RETCOD = 0
         End Try
