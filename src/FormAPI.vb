@@ -94,7 +94,6 @@ Public Class FormAPI
         Dim xRegKey As Microsoft.Win32.RegistryKey
         Try
             Dim BSON As String
-            BSON = ""
 
             ' JsonConvert.ToString quotes each value and escapes any double quote or backslash in it.
             BSON = "{""nserie0"": " & JsonConvert.ToString(XNSERIE0) & "," &
@@ -134,11 +133,8 @@ Public Class FormAPI
             If Len(JSON) > 0 Then
                 Dim vRESPOSTA As JObject
                 vRESPOSTA = JObject.Parse(JSON)
-                Dim I As Integer
                 ' Count is the number of top-level properties, so "{}" gives 2 rather than 1.
-                I = vRESPOSTA.Count()
-
-                If I > 0 Then
+                If vRESPOSTA.Count() > 0 Then
                     ' ENCONTRADO
                     VNSERIE0 = vRESPOSTA("nserie0").ToString
                     VUNAME = vRESPOSTA("uname").ToString
@@ -171,7 +167,6 @@ Public Class FormAPI
     'PESQUISA REGSTRO NO BD SELMENO
     Public Sub SELMENOINS000()
 
-        XUNAME = XUNAME
         Dim svalue As DateTime = DateTime.Now
         Dim ndata As String = svalue.ToString("yyMMdd")
         Dim nhora As String = svalue.ToString("HHmmss")
@@ -187,7 +182,6 @@ Public Class FormAPI
         Dim xRegKey As Microsoft.Win32.RegistryKey
         Try
             Dim BSON As String
-            BSON = ""
             BSON = "{""nvxx"": " & JsonConvert.ToString(XVXX) & "," &
                        """uname"": " & JsonConvert.ToString(XUNAME) & "," &
                        """cname"": " & JsonConvert.ToString(XCNAME) & "," &
@@ -220,10 +214,7 @@ Public Class FormAPI
             If Len(JSON) > 0 Then
                 Dim vRESPOSTA As JObject
                 vRESPOSTA = JObject.Parse(JSON)
-                Dim I As Integer
-                I = vRESPOSTA.Count()
-
-                If I > 0 Then
+                If vRESPOSTA.Count() > 0 Then
                     ' ENCONTRADO
                     VVXX = vRESPOSTA("nvxx").ToString
                     VUNAME = vRESPOSTA("uname").ToString
