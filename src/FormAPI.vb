@@ -93,10 +93,10 @@ Public Class FormAPI
 
         Dim xRegKey As Microsoft.Win32.RegistryKey
         Try
-            Dim BSON As String
+            Dim requestBody As String
 
             ' JsonConvert.ToString quotes each value and escapes any double quote or backslash in it.
-            BSON = "{""nserie0"": " & JsonConvert.ToString(XNSERIE0) & "," &
+            requestBody = "{""nserie0"": " & JsonConvert.ToString(XNSERIE0) & "," &
                       """uname"": " & JsonConvert.ToString(XUNAME) & "," &
                       """cname"": " & JsonConvert.ToString(XCNAME) & "," &
                       """ndata"": " & Chr(34) & ndata & Chr(34) & "," &
@@ -105,7 +105,7 @@ Public Class FormAPI
 
             ' ContentLength must count these UTF-8 bytes, not string characters, because accented
             ' names take more than one byte each.
-            Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(BSON)
+            Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(requestBody)
             Dim jsURL As String
             jsURL = My.Settings.URLREGISTRO & "/apiupdins"
 
@@ -181,14 +181,14 @@ Public Class FormAPI
         VUDATA = ""
         Dim xRegKey As Microsoft.Win32.RegistryKey
         Try
-            Dim BSON As String
-            BSON = "{""nvxx"": " & JsonConvert.ToString(XVXX) & "," &
+            Dim requestBody As String
+            requestBody = "{""nvxx"": " & JsonConvert.ToString(XVXX) & "," &
                        """uname"": " & JsonConvert.ToString(XUNAME) & "," &
                        """cname"": " & JsonConvert.ToString(XCNAME) & "," &
                        """ndata"": " & Chr(34) & ndata & Chr(34) & "," &
                        """nhora"": " & Chr(34) & nhora & Chr(34) & "}"
 
-            Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(BSON)
+            Dim byteArray() As Byte = System.Text.Encoding.UTF8.GetBytes(requestBody)
             Dim jsURL As String
             jsURL = My.Settings.URLREGISTRO & "/apiupdins000x"
 
