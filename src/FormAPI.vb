@@ -50,7 +50,7 @@ Public Class FormAPI
     Private Sub FormAPI_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         Dim xRegKey As Microsoft.Win32.RegistryKey
-        xRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\VALNERO")
+        xRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\VALNERO")
         XIDEV = xRegKey.GetValue("IDEV")
         XVXX = xRegKey.GetValue("IDVE")
         XUNAME = xRegKey.GetValue("UNAME")
@@ -59,7 +59,7 @@ Public Class FormAPI
         xRegKey.Close()
 
         ' The subkey name comes from IDEV, so the first key must be read before this one.
-        xRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\VALNERO\\" & XIDEV)
+        xRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\VALNERO\" & XIDEV)
         XNSERIE = xRegKey.GetValue("NSERIE")
         XNSERIE0 = xRegKey.GetValue("NSERIE0")
         XTIPO = xRegKey.GetValue("ITIPOPROT")
@@ -159,7 +159,7 @@ Public Class FormAPI
 
         ' CreateSubKey opens the key or creates it, and this runs outside the Try, so a result
         ' code is stored even when the request failed.
-        xRegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\VALNERO")
+        xRegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\VALNERO")
         xRegKey.SetValue("RETCOD", RETCOD)
         xRegKey.Close()
 
@@ -241,7 +241,7 @@ Public Class FormAPI
             RETCOD = 0
         End Try
 
-        xRegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\VALNERO")
+        xRegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\VALNERO")
         xRegKey.SetValue("RETCOD", RETCOD)
         xRegKey.Close()
 
