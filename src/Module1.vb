@@ -51,11 +51,10 @@ Module Module1
         ' In Visual Basic, Nothing compares equal to "", so Nothing also returns an empty string.
         If Numero = "" Then Return ""
 
-        Dim Aux As Integer = Len(Numero)
         Dim Result As String = ""
 
         ' Mid is 1-based, so the loop runs from 1 to Len inclusive.
-        For i As Integer = 1 To Aux
+        For i As Integer = 1 To Len(Numero)
             ' Character codes 48 to 57 are "0" to "9". Letters, spaces and punctuation fail this
             ' test and are dropped.
             If (Asc(Mid(Numero, i, 1)) >= 48 And Asc(Mid(Numero, i, 1)) <= 57) Then
